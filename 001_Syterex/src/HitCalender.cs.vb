@@ -540,14 +540,12 @@ Public Class Hitcalender
     'routine to initialise Days  as a collection
     ' ------------------------------------------------------------------
     Private Sub InitDays()
-        ' Only one CalendarDay is created, and it is refilled for every day. Its HTML must
-        ' therefore be taken with Draw inside the loop, before the next pass overwrites it. Every
-        ' entry added to mcolDays refers to this same object, so afterwards each entry holds the
-        ' last day's values.
-        Dim cday As New CalendarDay
+        ' A new CalendarDay is filled for every day, so each entry added to mcolDays holds its
+        ' own day's values.
         _CalenderDrawHtml = ""
         If mcolDays.Count > 0 Then mcolDays.Clear()
         For O As Integer = 1 To mnDaysInMonth
+            Dim cday As New CalendarDay
             With cday
                 .DateString = FormatDateTime(DateSerial(mnYear, mnMonth, O), DateFormat.ShortDate)
                 .dy = O.ToString()
