@@ -33,6 +33,9 @@ Public Class HitcalenderTests
         Assert.Contains("backgroundColor='Teal'", today)
         Assert.Contains("BACKGROUND-COLOR:'Pink'", DayButton(html, If(Date.Today.Day = 1, 2, 1)))
         Assert.DoesNotContain("<select", html)
+
+        Dim other As New Syterex.Hitcalender With {.ID = "Hitcalender1", .ShowDateSelect = False}
+        Assert.Contains("BACKGROUND-COLOR:'" & ColorTranslator.ToHtml(Color.LightGray) & "'", DayButton(other.ShowCalender(), If(Date.Today.Day = 1, 2, 1)))
     End Sub
 
     <Fact>

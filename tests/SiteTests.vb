@@ -20,7 +20,7 @@ Public Class SiteTests
         Assert.Equal(MonthName(Date.Today.Month) & " " & year, site.Title(html))
         Assert.Contains("top: 10px; position: absolute ; left: 10px", html)
         Assert.Matches("(?s)Sun.*Mon.*Tue.*Wed.*Thur.*Fri.*Sat", html)
-        Assert.Contains("BACKGROUND-COLOR:'MediumSlateBlue'", HitcalenderTests.DayButton(html, Date.Today.Day))
+        Assert.Contains("BACKGROUND-COLOR:'Orange'", HitcalenderTests.DayButton(html, Date.Today.Day))
         Assert.Contains("name='Hitcalender1prev'", html)
         Assert.Contains("name='Hitcalender1next'", html)
         Assert.Contains("<option value=""" & Date.Today.Month & """ selected>", html)
@@ -65,6 +65,8 @@ Public Class SiteTests
     <Fact>
     Public Sub APostbackToTheControlReachesItAndThePageComesBackWhole()
         Dim before = site.Open()
+        Assert.Contains("<span onclick=""__doPostBack(&#39;Hitcalender1&#39;,&#39;&#39;)""></span>", before)
+        Assert.DoesNotContain("onclick", Regex.Match(before, "<input[^>]*name=""TextBox1""").Value)
         Dim html = site.Post(before, target:="Hitcalender1")
         Assert.DoesNotContain("Hitcalender1", ViewState(before))
         Assert.Contains("Hitcalender1", ViewState(html))

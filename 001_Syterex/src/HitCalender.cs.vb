@@ -30,11 +30,10 @@ Public Class Hitcalender
     Public ZIndex As Integer
     Public TitlebarFont As String = "arial"
     ''' <summary>
-    ''' Shared, like the colour value fields below, so there is one value for every Hitcalender in
-    ''' the application domain. Each ShowCalender overwrites these before InitDays reads them.
+    ''' The cell sizes of this calendar. Each ShowCalender sets these before InitDays reads them.
     ''' </summary>
-    Public Shared gnCellWidth
-    Public Shared gnCellHeight
+    Public gnCellWidth
+    Public gnCellHeight
 
     Public Event hyearchanged(ByVal sender As Object, ByVal year As Long, ByVal e As System.EventArgs)
 
@@ -56,6 +55,7 @@ Public Class Hitcalender
         Public DateString As String
         Public OnClick As String
         Public mainclassClientID As String
+        Public mainclass As Hitcalender
         Public dy As String
         Public bNextline As Boolean
         Public cSelectedDate As String
@@ -78,26 +78,25 @@ Public Class Hitcalender
                 s = "<INPUT type='submit' value='" & dy & "' name='" & mainclassClientID & "'" & vbCrLf.ToString()
 
                 If dy.ToString().Trim() = cSelectedDate.ToString().Trim() Then
-                    s = s & " onmouseover=""javascript:{{this.style.backgroundColor='" & SelecteddateColorvalue.ToString() & "'}}"""
+                    s = s & " onmouseover=""javascript:{{this.style.backgroundColor='" & mainclass.SelecteddateColorvalue.ToString() & "'}}"""
                 Else
-                    s = s & " onmouseover=""javascript:{{this.style.backgroundColor='" & HCmdButtonsmouseovercolorvalue.ToString() & "'}}"""
+                    s = s & " onmouseover=""javascript:{{this.style.backgroundColor='" & mainclass.HCmdButtonsmouseovercolorvalue.ToString() & "'}}"""
                 End If
 
-                ' Only the day number is compared, so that day is marked as today in every month
-                ' and year shown.
-                If dy = DateTime.Today.Day.ToString() Then
-                    s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & TodayBGColorvalue.ToString() & "'}}"""
+                ' The whole date is compared, so today is marked only in its own month and year.
+                If DateString = FormatDateTime(DateTime.Today, DateFormat.ShortDate) Then
+                    s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & mainclass.TodayBGColorvalue.ToString() & "'}}"""
                 Else
                     If dy.ToString().Trim() = cSelectedDate.ToString().Trim() Then
-                        s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & SelecteddateColorvalue.ToString() & "'}}"""
+                        s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & mainclass.SelecteddateColorvalue.ToString() & "'}}"""
                     Else
-                        s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & HCmdButtonsBackcolorvalue.ToString() & "'}}"""
+                        s = s & " onmouseout=""javascript:{{this.style.backgroundColor='" & mainclass.HCmdButtonsBackcolorvalue.ToString() & "'}}"""
                     End If
                 End If
 
-                s = s & " Style=""HEIGHT:" & "'" & gnCellHeight & "' ;"
-                s = s & " WIDTH:" & "'" & gnCellWidth & "' ;"
-                s = s & " COLOR:" & "'" & HCmdButtonsForecolorvalue.ToString() & "' ;"
+                s = s & " Style=""HEIGHT:" & "'" & mainclass.gnCellHeight & "' ;"
+                s = s & " WIDTH:" & "'" & mainclass.gnCellWidth & "' ;"
+                s = s & " COLOR:" & "'" & mainclass.HCmdButtonsForecolorvalue.ToString() & "' ;"
 
                 If Cfontbold = True Then
                     s = s & " FONT-WEIGHT:bold ; "
@@ -113,16 +112,16 @@ Public Class Hitcalender
                 ' inside the quotes.
                 s += " TEXT-DECORATION:'" & IIf((CUnderline = True), " underline ", " ") & IIf((COverline = True), " overline ", " ") & IIf((CStrikeout = True), " line-through ", " ") & "' ;"
                 ' When today is also the selected day, today's colour wins.
-                If dy = DateTime.Today.Day.ToString() Then
-                    s = s & " BACKGROUND-COLOR:" & "'" & TodayBGColorvalue.ToString() & "'"""
+                If DateString = FormatDateTime(DateTime.Today, DateFormat.ShortDate) Then
+                    s = s & " BACKGROUND-COLOR:" & "'" & mainclass.TodayBGColorvalue.ToString() & "'"""
                 ElseIf dy.ToString().Trim() = cSelectedDate.ToString().Trim() Then
-                    s = s & " BACKGROUND-COLOR:" & "'" & SelecteddateColorvalue.ToString() & "'"""
+                    s = s & " BACKGROUND-COLOR:" & "'" & mainclass.SelecteddateColorvalue.ToString() & "'"""
                 Else
-                    s = s & " BACKGROUND-COLOR:'" + HCmdButtonsBackcolorvalue.ToString() + "'"""
+                    s = s & " BACKGROUND-COLOR:'" + mainclass.HCmdButtonsBackcolorvalue.ToString() + "'"""
                 End If
                 s = s & " runat=server>" & vbCrLf.ToString()
 
-                Draw = Draw & Hitcalender.send("<td height=""" & Hitcalender.gnCellHeight & """ width=""" & Hitcalender.gnCellWidth & """align=""center"">" & s.Trim() & "</td>")
+                Draw = Draw & Hitcalender.send("<td height=""" & mainclass.gnCellHeight & """ width=""" & mainclass.gnCellWidth & """align=""center"">" & s.Trim() & "</td>")
                 If bNextline = True Then
                     Draw = Draw & Hitcalender.send("<tr>")
                     Draw = Draw & Hitcalender.send("</tr>")
@@ -130,7 +129,7 @@ Public Class Hitcalender
                 End If
 
             Catch ex As Exception
-
+                Throw
             End Try
         End Function
     End Class
@@ -243,11 +242,7 @@ Public Class Hitcalender
         End Set
     End Property
     Private _HCmdButtonsmouseovercolor As System.Drawing.Color
-    ''' <summary>
-    ''' Shared, so setting this colour on any Hitcalender changes the mouse-over colour for every
-    ''' instance until it is set again.
-    ''' </summary>
-    Private Shared _HCmdButtonsmouseovercolorvalue As String
+    Private _HCmdButtonsmouseovercolorvalue As String
 
     <Description("This Represents MouseOverColor of Buttons")> _
     Public Property HCmdButtonsmouseovercolor() As System.Drawing.Color
@@ -261,7 +256,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property HCmdButtonsmouseovercolorvalue() As String
+    Private Property HCmdButtonsmouseovercolorvalue() As String
 
 
         Get
@@ -273,7 +268,7 @@ Public Class Hitcalender
     End Property
     '
     Private _Backcolor As System.Drawing.Color = System.Drawing.Color.LightGray
-    Private Shared _HCmdButtonsBackcolorvalue As String
+    Private _HCmdButtonsBackcolorvalue As String
 
     <Description("This Represents BackColor of Buttons")> _
     Public Overrides Property BackColor() As System.Drawing.Color
@@ -286,7 +281,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property HCmdButtonsBackcolorvalue() As String
+    Private Property HCmdButtonsBackcolorvalue() As String
 
 
         Get
@@ -298,7 +293,7 @@ Public Class Hitcalender
     End Property
     '
     Private _ForeColor As System.Drawing.Color = System.Drawing.Color.Black
-    Private Shared _HCmdButtonsForecolorvalue As String
+    Private _HCmdButtonsForecolorvalue As String
 
     <Description("This Represents ForeColor of Buttons")> _
     Public Overrides Property ForeColor() As System.Drawing.Color
@@ -311,7 +306,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property HCmdButtonsForecolorvalue() As String
+    Private Property HCmdButtonsForecolorvalue() As String
 
 
         Get
@@ -323,7 +318,7 @@ Public Class Hitcalender
     End Property
     '
     Private _TitlebarColor As System.Drawing.Color = System.Drawing.Color.RoyalBlue
-    Private Shared _TitlebarColorvalue As String
+    Private _TitlebarColorvalue As String
 
     <Description("This Represents TitlebarColor of Calender")> _
     Public Property TitlebarColor() As System.Drawing.Color
@@ -336,7 +331,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property TitlebarColorvalue() As String
+    Private Property TitlebarColorvalue() As String
 
 
         Get
@@ -348,7 +343,7 @@ Public Class Hitcalender
     End Property
     '
     Private _TodayBGColor As System.Drawing.Color = System.Drawing.Color.Orange
-    Private Shared _TodayBGColorvalue As String
+    Private _TodayBGColorvalue As String
 
     <Description("This Represents Today BackGround Color of Calender")> _
     Public Property TodayBGColor() As System.Drawing.Color
@@ -361,7 +356,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property TodayBGColorvalue() As String
+    Private Property TodayBGColorvalue() As String
 
 
         Get
@@ -373,10 +368,6 @@ Public Class Hitcalender
     End Property
     '
     Private _TitlebarFontColor As System.Drawing.Color = System.Drawing.Color.White
-    ''' <summary>
-    ''' Unlike the other colour values this one belongs to the instance, so each new control that
-    ''' leaves it unset falls back to White.
-    ''' </summary>
     Private _TitlebarFontColorvalue As String
 
     <Description("This Represents Titlebar FontColor of Calender")> _
@@ -402,7 +393,7 @@ Public Class Hitcalender
     End Property
     '
     Private _SelecteddateColor As System.Drawing.Color = System.Drawing.Color.DarkCyan
-    Private Shared _SelecteddateColorvalue As String
+    Private _SelecteddateColorvalue As String
 
     <Description("This Represents Selected Date Color of Calender")> _
     Public Property SelectedDateColor() As System.Drawing.Color
@@ -415,7 +406,7 @@ Public Class Hitcalender
         End Set
     End Property
 
-    Private Shared Property SelecteddateColorvalue() As String
+    Private Property SelecteddateColorvalue() As String
 
         Get
             Return _SelecteddateColorvalue
@@ -550,6 +541,7 @@ Public Class Hitcalender
                 .DateString = FormatDateTime(DateSerial(mnYear, mnMonth, O), DateFormat.ShortDate)
                 .dy = O.ToString()
                 .mainclassClientID = Me.ClientID.ToString() + O.ToString().Trim()
+                .mainclass = Me
                 .bNextline = False
                 .cSelectedDate = SetDate.Day.ToString()
                 .Cfontbold = _CFontBold
@@ -643,20 +635,17 @@ Public Class Hitcalender
         Else
             nCellHeight = CInt((cHeight - 80) / 5)
         End If
-        ' A default applies only while a value is still Nothing, so once any control sets a shared
-        ' colour it stays. These must be filled before InitDays, because Draw calls ToString on
-        ' them. An exception there is swallowed and that day's cell is left out.
+        ' A default applies only while a value is still Nothing, so a colour set on this control
+        ' stays. These must be filled before InitDays, because Draw calls ToString on them.
         If HCmdButtonsmouseovercolorvalue Is Nothing Then HCmdButtonsmouseovercolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray).ToString()
         If HCmdButtonsBackcolorvalue Is Nothing Then HCmdButtonsBackcolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray).ToString()
         If HCmdButtonsForecolorvalue Is Nothing Then HCmdButtonsForecolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Black).ToString()
         If TitlebarColorvalue Is Nothing Then TitlebarColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.RoyalBlue).ToString()
         If TitlebarFontColorvalue Is Nothing Then TitlebarFontColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.White).ToString()
-        ' Until TodayBGColor is set, today's cell is drawn MediumSlateBlue, not the Orange held in
-        ' _TodayBGColor.
-        If TodayBGColorvalue Is Nothing Then TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.MediumSlateBlue).ToString()
+        If TodayBGColorvalue Is Nothing Then TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Orange).ToString()
         If SelecteddateColorvalue Is Nothing Then SelecteddateColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.DarkCyan).ToString()
 
-        ' These are set before InitDays because Draw reads these shared sizes for every day cell.
+        ' These are set before InitDays because Draw reads these sizes for every day cell.
         gnCellWidth = nCellWidth
         gnCellHeight = nCellHeight
         ' A width of 300 gives Fix(1.5) = 1, and the title font size written below is then 1 + 1.5
@@ -865,6 +854,7 @@ Public Class Hitcalender
     End Function
     ' -------------------------------------------------------------------
     Protected Overrides Sub OnInit(ByVal e As EventArgs)
+        MyBase.OnInit(e)
 
         Dim s As String
         Try
@@ -887,11 +877,15 @@ Public Class Hitcalender
     End Sub
     Protected Overrides Sub Render(ByVal output As System.Web.UI.HtmlTextWriter)
         Try
+            ' The onclick goes on an empty span of the control's own: around the calendar it would
+            ' post back as soon as its month or year list is clicked open.
             output.AddAttribute("onclick", Page.GetPostBackEventReference(Me))
+            output.RenderBeginTag(HtmlTextWriterTag.Span)
+            output.RenderEndTag()
             output.Write(ShowCalender())
 
         Catch ex As System.Exception
-
+            Throw
         End Try
 
     End Sub
@@ -911,7 +905,7 @@ Public Class Hitcalender
             Dim Formdataname As String
             ' The first form key that starts with ClientID is taken as the clicked button, and its
             ' suffix after ClientID is read below.
-            For i = 0 To Page.Request.Form.Keys.Count
+            For i = 0 To Page.Request.Form.Keys.Count - 1
                 If Page.Request.Form.Keys(i).ToString.IndexOf(Me.ClientID.ToString(), 0) = 0 Then
                     Formdataname = Page.Request.Form.Keys(i).ToString
                     Exit For
