@@ -5,7 +5,7 @@
 set -e
 root=$(cd "$(dirname "$0")" && pwd)
 port=${1:-8080}
-app=$root/002_WebCalenderControl/src
+app=$root/WebCalenderControl
 dotnet build "$app/WebCalenderControl.vbproj" -nologo -v q
 run=$(mktemp -d)
 trap 'kill $(jobs -p) 2>/dev/null; wait; rm -rf "$run"' EXIT
