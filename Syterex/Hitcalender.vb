@@ -216,8 +216,7 @@ Public Class Hitcalender
     ''' </summary>
     Private Property SetDate() As DateTime
         Get
-            Dim thisdate = New Object()
-            thisdate = ViewState("setdate")
+            Dim thisdate = ViewState("setdate")
             _setdate = CType(thisdate, DateTime)
             If thisdate Is Nothing Then
                 _setdate = DateTime.Now
@@ -228,7 +227,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As DateTime)
             ViewState("setdate") = Value
-            _setdate = CType(ViewState("setdate"), DateTime)
+            _setdate = Value
         End Set
     End Property
 
@@ -251,7 +250,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _HCmdButtonsmouseovercolor = Value
-            HCmdButtonsmouseovercolorvalue = System.Drawing.ColorTranslator.ToHtml(_HCmdButtonsmouseovercolor).ToString()
+            HCmdButtonsmouseovercolorvalue = System.Drawing.ColorTranslator.ToHtml(_HCmdButtonsmouseovercolor)
 
         End Set
     End Property
@@ -277,7 +276,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _Backcolor = Value
-            HCmdButtonsBackcolorvalue = System.Drawing.ColorTranslator.ToHtml(_Backcolor).ToString()
+            HCmdButtonsBackcolorvalue = System.Drawing.ColorTranslator.ToHtml(_Backcolor)
         End Set
     End Property
 
@@ -302,7 +301,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _ForeColor = Value
-            HCmdButtonsForecolorvalue = System.Drawing.ColorTranslator.ToHtml(_ForeColor).ToString()
+            HCmdButtonsForecolorvalue = System.Drawing.ColorTranslator.ToHtml(_ForeColor)
         End Set
     End Property
 
@@ -327,7 +326,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _TitlebarColor = Value
-            TitlebarColorvalue = System.Drawing.ColorTranslator.ToHtml(_TitlebarColor).ToString()
+            TitlebarColorvalue = System.Drawing.ColorTranslator.ToHtml(_TitlebarColor)
         End Set
     End Property
 
@@ -352,7 +351,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _TodayBGColor = Value
-            TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(_TodayBGColor).ToString()
+            TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(_TodayBGColor)
         End Set
     End Property
 
@@ -377,7 +376,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _TitlebarFontColor = Value
-            TitlebarFontColorvalue = System.Drawing.ColorTranslator.ToHtml(_TitlebarFontColor).ToString()
+            TitlebarFontColorvalue = System.Drawing.ColorTranslator.ToHtml(_TitlebarFontColor)
         End Set
     End Property
 
@@ -402,7 +401,7 @@ Public Class Hitcalender
         End Get
         Set(ByVal Value As System.Drawing.Color)
             _SelecteddateColor = Value
-            SelecteddateColorvalue = System.Drawing.ColorTranslator.ToHtml(_SelecteddateColor).ToString()
+            SelecteddateColorvalue = System.Drawing.ColorTranslator.ToHtml(_SelecteddateColor)
         End Set
     End Property
 
@@ -617,7 +616,7 @@ Public Class Hitcalender
 
         ' This must run first, because Totaldays, InitDays and DrawDateSelect all read the month
         ' fields it fills from the stored date.
-        procSetDate((SetDate))
+        procSetDate(SetDate)
 
         Dim Totaldays As Int32
         Dim nCellHeight As Object
@@ -637,13 +636,13 @@ Public Class Hitcalender
         End If
         ' A default applies only while a value is still Nothing, so a colour set on this control
         ' stays. These must be filled before InitDays, because Draw calls ToString on them.
-        If HCmdButtonsmouseovercolorvalue Is Nothing Then HCmdButtonsmouseovercolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray).ToString()
-        If HCmdButtonsBackcolorvalue Is Nothing Then HCmdButtonsBackcolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray).ToString()
-        If HCmdButtonsForecolorvalue Is Nothing Then HCmdButtonsForecolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Black).ToString()
-        If TitlebarColorvalue Is Nothing Then TitlebarColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.RoyalBlue).ToString()
-        If TitlebarFontColorvalue Is Nothing Then TitlebarFontColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.White).ToString()
-        If TodayBGColorvalue Is Nothing Then TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Orange).ToString()
-        If SelecteddateColorvalue Is Nothing Then SelecteddateColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.DarkCyan).ToString()
+        If HCmdButtonsmouseovercolorvalue Is Nothing Then HCmdButtonsmouseovercolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray)
+        If HCmdButtonsBackcolorvalue Is Nothing Then HCmdButtonsBackcolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.LightGray)
+        If HCmdButtonsForecolorvalue Is Nothing Then HCmdButtonsForecolorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Black)
+        If TitlebarColorvalue Is Nothing Then TitlebarColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.RoyalBlue)
+        If TitlebarFontColorvalue Is Nothing Then TitlebarFontColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.White)
+        If TodayBGColorvalue Is Nothing Then TodayBGColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.Orange)
+        If SelecteddateColorvalue Is Nothing Then SelecteddateColorvalue = System.Drawing.ColorTranslator.ToHtml(System.Drawing.Color.DarkCyan)
 
         ' These are set before InitDays because Draw reads these sizes for every day cell.
         gnCellWidth = nCellWidth
@@ -780,7 +779,6 @@ Public Class Hitcalender
         Dim nStartYear As Integer
         Dim nEndYear As Integer
         Dim listcontrol As New DropDownList
-        listcontrol = New DropDownList
         listcontrol.ID = Me.ClientID & "month"
 
         Dim months As String = ""
@@ -839,12 +837,12 @@ Public Class Hitcalender
         mnMonth = dDate.Month
         mnYear = dDate.Year
         mnDaysInMonth = DateTime.DaysInMonth(mnYear, mnMonth)
-        cal.SelectedDate = FormatDateTime(DateSerial(mnYear, mnMonth, 1), DateFormat.GeneralDate)           'and work out start/end cells
+        cal.SelectedDate = DateSerial(mnYear, mnMonth, 1)           'and work out start/end cells
 
         ' DayOfWeek counts Sunday as 0, so after the +1 below mnDayMonthStarts runs from 1
         ' (Sunday) to 7 (Saturday) and is the grid column of day 1. A month starting on a
         ' Wednesday gives 3 + 1 = 4, with three blank cells before it.
-        mnDayMonthStarts = Date.Parse(CStr(FormatDateTime(DateSerial(mnYear, mnMonth, 1), DateFormat.GeneralDate))).DayOfWeek
+        mnDayMonthStarts = DateSerial(mnYear, mnMonth, 1).DayOfWeek
         mnDayMonthStarts = mnDayMonthStarts + 1
     End Sub
     ' helper to output HTML followed by a CR/LF
@@ -869,7 +867,7 @@ Public Class Hitcalender
 
             ' This runs after the style loop and gives every instance a z-index of 1001, whatever
             ' was set before init.
-            Me.ZIndex = Val("1001")
+            Me.ZIndex = 1001
 
         Catch ex As System.Exception
 
@@ -897,10 +895,10 @@ Public Class Hitcalender
 
     Private Sub raisecontrolspostevents(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim myday = New Object()
-            Dim mymonth = New Object()
-            Dim myyear = New Object()
-            Dim mydate = New Object()
+            Dim myday As Object
+            Dim mymonth As Object
+            Dim myyear As Object
+            Dim mydate As Object
             Dim i As Long
             Dim Formdataname As String
             ' The first form key that starts with ClientID is taken as the clicked button, and its
@@ -947,7 +945,7 @@ Public Class Hitcalender
                 myday = "1"
                 mymonth = SetDate.Month.ToString()
                 myyear = SetDate.Year.ToString()
-                mydate = DateSerial(CInt(SetDate.Year), CInt(SetDate.Month), CInt(myday))
+                mydate = DateSerial(SetDate.Year, SetDate.Month, CInt(myday))
                 SetDate = CDate(mydate)
 
                 RaiseEvent hmonthchanged(Me, CInt(myday), CInt(mymonth), CLng(myyear), CDate(mydate), e)
@@ -956,7 +954,7 @@ Public Class Hitcalender
                 myday = "1"
                 mymonth = SetDate.Month.ToString()
                 myyear = SetDate.Year.ToString()
-                mydate = DateSerial(CInt(SetDate.Year), CInt(SetDate.Month), CInt(myday))
+                mydate = DateSerial(SetDate.Year, SetDate.Month, CInt(myday))
                 SetDate = CDate(mydate)
                 RaiseEvent hmonthchanged(Me, CInt(myday), CInt(mymonth), CLng(myyear), CDate(mydate), e)
             Else
