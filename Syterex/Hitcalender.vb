@@ -774,7 +774,7 @@ Public Class Hitcalender
 
     Private Function DrawDateSelect() As String
 
-        Dim mnCurrentDay As Integer
+        Dim nMonth As Integer
         Dim nCount As Integer
         Dim nStartYear As Integer
         Dim nEndYear As Integer
@@ -786,14 +786,14 @@ Public Class Hitcalender
         months = months & Hitcalender.send("	<tr>")
         months = months & Hitcalender.send("	<td><select name='" & Me.ClientID & "month' onchange=""" & Page.GetPostBackEventReference(listcontrol, Me.ClientID & "monthchanged") & """>")
 
-        For mnCurrentDay = 1 To 12
-            months = months & "<option value=""" & CStr(mnCurrentDay) & """"
+        For nMonth = 1 To 12
+            months = months & "<option value=""" & CStr(nMonth) & """"
             ' mdDate is set by procSetDate from SetDate, so this selection depends on ShowCalender
             ' having called procSetDate before DrawDateSelect.
-            If mnCurrentDay = Month(mdDate) Then
-                months = months & Hitcalender.send(" selected>" & MonthName(mnCurrentDay, True) & "</option>")
+            If nMonth = Month(mdDate) Then
+                months = months & Hitcalender.send(" selected>" & MonthName(nMonth, True) & "</option>")
             Else
-                months = months & Hitcalender.send(">" & MonthName(mnCurrentDay, True) & "</option>")
+                months = months & Hitcalender.send(">" & MonthName(nMonth, True) & "</option>")
             End If
         Next
 
